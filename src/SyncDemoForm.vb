@@ -61,7 +61,7 @@ Public Class SyncDemoForm
 
     Protected Sub UpdateLabel()
         While (True)
-            m_CounterLabel.Text = m_MyClass.Counter.ToString()
+            Invoke(New System.Windows.Forms.MethodInvoker(Sub() m_CounterLabel.Text = m_MyClass.Counter.ToString()))
             System.Threading.Thread.Sleep(300)
         End While
 
