@@ -25,7 +25,6 @@ Public Class SyncDemoTests
         Dim label As Control = form.Controls("m_CounterLabel")
         Dim first As Integer = WaitForLabelAbove(label, 0)
         WaitForLabelAbove(label, first)
-        form.Hide()
     End Sub
 
     Private Shared Function WaitForLabelAbove(label As Control, value As Integer) As Integer
