@@ -52,7 +52,11 @@ Public Class SyncDemoForm
         ' Raises the counter about three times a second. Each click starts another pair of
         ' threads.
         While (True)
-            m_MyClass.Counter += 1
+            ' Holds the counter between the read and the write, so threads from other clicks lose no
+            ' increment.
+            SyncLock m_MyClass
+                m_MyClass.Counter += 1
+            End SyncLock
             System.Threading.Thread.Sleep(300)
         End While
 

@@ -27,6 +27,35 @@ Public Class SyncDemoTests
         WaitForLabelAbove(label, first)
     End Sub
 
+    <Fact>
+    Public Sub CounterThreadsStartedTogetherLoseNoIncrement()
+        For round As Integer = 1 To 3
+            Using form As New ThreadBodies()
+                Assert.Equal(50, form.RaiseAtOnce(50))
+            End Using
+        Next
+    End Sub
+
+    ' Runs the thread bodies that the Create Threads button starts.
+    Private Class ThreadBodies
+        Inherits SyncDemoForm
+
+        Public Function RaiseAtOnce(threads As Integer) As Integer
+            Dim start As New Barrier(threads)
+            For i As Integer = 1 To threads
+                Dim worker As New Thread(Sub()
+                                             start.SignalAndWait()
+                                             IncrementCounter()
+                                         End Sub)
+                worker.IsBackground = True
+                worker.Start()
+            Next
+            ' Each thread has raised the counter once; the next raise comes 300 ms after that.
+            Thread.Sleep(200)
+            Return m_MyClass.Counter
+        End Function
+    End Class
+
     Private Shared Function WaitForLabelAbove(label As Control, value As Integer) As Integer
         Dim deadline As DateTime = DateTime.Now.AddSeconds(10)
         While Integer.Parse(label.Text) <= value
