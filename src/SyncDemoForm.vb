@@ -34,7 +34,7 @@ Public Class SyncDemoForm
 
         counterThread = New Thread(AddressOf IncrementCounter)
 
-        ' Background threads end when the form closes, so the endless loops below need no exit
+        ' Background threads end when the program ends, so the counter's endless loop needs no exit
         ' condition.
         counterThread.IsBackground = True
         counterThread.Start()
@@ -65,7 +65,12 @@ Public Class SyncDemoForm
 
     Protected Sub UpdateLabel()
         While (True)
-            Invoke(New System.Windows.Forms.MethodInvoker(Sub() m_CounterLabel.Text = m_MyClass.Counter.ToString()))
+            Try
+                Invoke(New System.Windows.Forms.MethodInvoker(Sub() m_CounterLabel.Text = m_MyClass.Counter.ToString()))
+            Catch ex As InvalidOperationException
+                ' The form has closed before the program ended; there is no label left to show.
+                Return
+            End Try
             System.Threading.Thread.Sleep(300)
         End While
 

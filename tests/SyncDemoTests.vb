@@ -36,6 +36,14 @@ Public Class SyncDemoTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub LabelThreadEndsQuietlyOnceTheFormHasClosed()
+        Dim form As New ThreadBodies()
+        form.Show()
+        form.Close()
+        form.RunUpdateLabel()
+    End Sub
+
     ' Runs the thread bodies that the Create Threads button starts.
     Private Class ThreadBodies
         Inherits SyncDemoForm
@@ -54,6 +62,10 @@ Public Class SyncDemoTests
             Thread.Sleep(200)
             Return m_MyClass.Counter
         End Function
+
+        Public Sub RunUpdateLabel()
+            UpdateLabel()
+        End Sub
     End Class
 
     Private Shared Function WaitForLabelAbove(label As Control, value As Integer) As Integer
